@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="invalidkey.aspx.vb" Inherits="error_invalidkey" EnableSessionState="True" ViewStateEncryptionMode="Always" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="invalidkey.aspx.vb" Inherits="error_invalidkey" EnableSessionState="True" ViewStateEncryptionMode="Always" %>
 
 <!DOCTYPE html>
 
